@@ -34,7 +34,7 @@ Public Class MtcInterface
     Private splitkeyword As String
     Private usbDescriptor As Structures.USB_DEVICE_DESCRIPTOR
 
-    Private Declare Function Uusbd_GetDeviceDescriptor Lib "..\uusbd.dll" (ByVal husb As IntPtr, ByVal descriptor As Structures.USB_DEVICE_DESCRIPTOR)
+    Private Declare Function Uusbd_GetDeviceDescriptor Lib "..\uusbd.dll" (ByVal husb As IntPtr, ByRef descriptor As Structures.USB_DEVICE_DESCRIPTOR) As Boolean
     Private Declare Function Uusbd_Open Lib "..\uusbd.dll" () As IntPtr
     Private Declare Sub Uusbd_Close Lib "..\uusbd.dll" (ByVal husb As IntPtr)
     Private Declare Function Uusbd_OpenPipe Lib "..\uusbd.dll" (ByVal husb As IntPtr, ByVal interface_num As Byte, ByVal pipe_num As Byte) As IntPtr
@@ -82,7 +82,39 @@ Public Class MtcInterface
     End Sub
 
     Public Sub ConvertNotchCodeToRanges(ByVal NotchCode As Byte, ByVal RecentNotchCode As Byte)
-
+        ' Raises the notch's LeverMoved on axis 3 as Tick does: the first matching code wins, in
+        ' the order EB, B8 down to B1, N, P1 to P5.
+        If NotchCode = settings.NotchCode.EB Then
+            Me.onLeverMoved(3, If(settings.EBToB8, -8, -9))
+        ElseIf NotchCode = settings.NotchCode(8) Then
+            Me.onLeverMoved(3, If(settings.B8Skip, -9, -8))
+        ElseIf NotchCode = settings.NotchCode(7) Then
+            Me.onLeverMoved(3, -7)
+        ElseIf NotchCode = settings.NotchCode(6) Then
+            Me.onLeverMoved(3, -6)
+        ElseIf NotchCode = settings.NotchCode(5) Then
+            Me.onLeverMoved(3, -5)
+        ElseIf NotchCode = settings.NotchCode(4) Then
+            Me.onLeverMoved(3, -4)
+        ElseIf NotchCode = settings.NotchCode(3) Then
+            Me.onLeverMoved(3, -3)
+        ElseIf NotchCode = settings.NotchCode(2) Then
+            Me.onLeverMoved(3, -2)
+        ElseIf NotchCode = settings.NotchCode(1) Then
+            Me.onLeverMoved(3, -1)
+        ElseIf NotchCode = settings.NotchCode.Nutral Then
+            Me.onLeverMoved(3, 0)
+        ElseIf NotchCode = settings.NotchCode.Power(1) Then
+            Me.onLeverMoved(3, 1)
+        ElseIf NotchCode = settings.NotchCode.Power(2) Then
+            Me.onLeverMoved(3, 2)
+        ElseIf NotchCode = settings.NotchCode.Power(3) Then
+            Me.onLeverMoved(3, 3)
+        ElseIf NotchCode = settings.NotchCode.Power(4) Then
+            Me.onLeverMoved(3, If(settings.P4ToP5, 5, 4))
+        ElseIf NotchCode = settings.NotchCode.Power(5) Then
+            Me.onLeverMoved(3, If(settings.P5disable, 4, 5))
+        End If
     End Sub
 
     Public Sub ConvertReverserCodeToRanges(ByVal NotchCode As Byte, ByVal RecentNotchCode As Byte)
@@ -397,6 +429,7 @@ Public Class MtcInterface
         Dim DeviceDescriptor As Structures.USB_DEVICE_DESCRIPTOR
         Uusbd_GetDeviceDescriptor(husb, DeviceDescriptor)
         Debug.Print(DeviceDescriptor.idVendor.ToString() + " " + DeviceDescriptor.idProduct.ToString())
+        Return {DeviceDescriptor.idVendor, DeviceDescriptor.idProduct}
     End Function
     Public Sub closeHandler()
         Try
