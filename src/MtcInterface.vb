@@ -242,10 +242,9 @@ Public Class MtcInterface
             End Select
 
 
-            ' Convert.ToString with base 2 drops leading zeros, so these indexes count from
-            ' the leftmost 1. They land on fixed bits only when bit 7 of buffer(2) is set:
-            ' &H90 gives "10010000", and frame(3) is then bit 4.
-            frame = Convert.ToString(buffer(2), 2)
+            ' Padded to eight digits, so frame(n) is bit 7 - n: &H10 gives "00010000", and
+            ' frame(3) is then bit 4.
+            frame = Convert.ToString(buffer(2), 2).PadLeft(8, "0"c)
             ' Each branch returns, so at most one button edge is raised per Tick, checked in
             ' the order C, A (frame 4), A (frame 5), D, ATS. A later button's change waits for
             ' the next tick. The lever events above have already been raised by then.

@@ -34,7 +34,7 @@ Public Class MtcInterfaceTests
         Directory.Delete(folder, True)
     End Sub
 
-    ''' <summary>A controller report: &amp;H54, reverser and notch code, buttons (bit 7 always set).</summary>
+    ''' <summary>A controller report: &amp;H54, reverser and notch code, buttons.</summary>
     Private Shared Function Report(ByVal code As Byte, Optional ByVal buttons As Byte = &H80) As Byte()
         Return {&H54, code, buttons, 0, 0, 0, 0, 0}
     End Function
@@ -73,11 +73,14 @@ Public Class MtcInterfaceTests
 
     <Fact>
     Public Sub TickTurnsReportsIntoLeverAndKeyEvents()
-        ' Profile A: notch &H0A is P1, reverser &H00 is forward; ButtonC (bit 4) is setting 2.
-        LoadWith(1, Report(&HA), Report(&HA, &H90), Report(&HA))
+        ' Profile A: notch &H0A is P1, reverser &H00 is forward; ButtonC (bit 4) is setting 2,
+        ' with or without bit 7.
+        LoadWith(1, Report(&HA), Report(&HA, &H90), Report(&HA), Report(&HA, &H10), Report(&HA, &H0))
         Assert.Equal({"Lever 3 1", "Lever 0 1",
                       "Lever 3 1", "Lever 0 1", "Down -1 2",
-                      "Lever 3 1", "Lever 0 1", "Up -1 2"}, TickAll(3))
+                      "Lever 3 1", "Lever 0 1", "Up -1 2",
+                      "Lever 3 1", "Lever 0 1", "Down -1 2",
+                      "Lever 3 1", "Lever 0 1", "Up -1 2"}, TickAll(5))
     End Sub
 
     <Fact>
