@@ -156,7 +156,7 @@ Public Class SettingClass
                GetPrivateProfileString("Summary", "Title", System.IO.Path.GetFileNameWithoutExtension(vv), buffer, 512, vv)
                titles(i) = buffer.ToString
 
-               GetPrivateProfileString("Code", "EB", "01", buffer, 512, settingFilename)
+               GetPrivateProfileString("Code", "EB", "FF", buffer, 512, vv)
                ' Convert.ToByte with base 16 throws on non-hex text and on values above FF. A
                ' missing key gives "FF".
                KeyCodes(i, 1) = Convert.ToByte(buffer.ToString, 16)

@@ -91,9 +91,11 @@ Public Class MtcInterfaceTests
 
     <Fact>
     Public Sub ChosenProfileDecidesTheCodes()
-        ' Profile B: notch &H0A is P2, reverser &H00 is back.
-        LoadWith(2, Report(&HA))
-        Assert.Equal({"Lever 3 2", "Lever 0 -1"}, TickAll(1))
+        ' Profile B: notch &H0A is P2, reverser &H00 is back, and EB is its own code, here &H0E.
+        Dim profileB As String = Path.Combine(folder, "MasconTypeB.ini")
+        File.WriteAllText(profileB, File.ReadAllText(profileB).Replace("EB=00", "EB=0E"))
+        LoadWith(2, Report(&HA), Report(&HE))
+        Assert.Equal({"Lever 3 2", "Lever 0 -1", "Lever 3 -9", "Lever 0 -1"}, TickAll(2))
     End Sub
 
     <Theory>
