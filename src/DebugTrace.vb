@@ -31,8 +31,8 @@ Public Class DebugTrace
     ''' <param name="Subject">デバッグ内容</param>
     ''' <param name="Detail">デバッグ詳細</param>
     Public Shared Sub Add(ByVal Subject As String, ByVal Detail As String)
-        ' "hh" is the 12-hour clock with no AM/PM marker, so 13:05:00 is stored as 01:05:00.
-        DebugTime.Add(Now.ToString("hh:mm:ss"))
+        ' "HH" is the 24-hour clock, so 13:05:00 is stored as 13:05:00.
+        DebugTime.Add(Now.ToString("HH:mm:ss"))
         DebugSubject.Add(Subject)
         DebugDetail.Add(Detail)
         ' Only the detail goes to the debug output, under the category "MtcInterface::Debug".

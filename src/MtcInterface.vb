@@ -60,6 +60,7 @@ Public Class MtcInterface
             f.ShowDialog(owner)
             If reconnect Then Me.Reconnection()
         Loop While reconnect
+        f.Dispose()
     End Sub
 
     Public Sub [Load](ByVal settingsPath As String) Implements IInputDevice.Load
@@ -147,7 +148,8 @@ Public Class MtcInterface
         End If
 
 
-        ReadFile(h0, buffer, 8, readbytes, Nothing)
+        ' A failed read leaves the buffer as it was, so nothing is decoded this tick.
+        If Not ReadFile(h0, buffer, 8, readbytes, Nothing) Then Return
 
         ' Each byte is written in hex without padding, so &H05 shows as "5" and the trace is
         ' not fixed width.
@@ -441,7 +443,7 @@ Public Class MtcInterface
 
                     MessageBox.Show("例外が発生しましたため、BveTsを終了します。" + vbCrLf + "このプラグインを無効にしてBveを起動するには、例外発生時に[無視]を選択してください。", "MtcInterface: 例外 " + ex.ToString() + " が発生しました。", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Case System.Windows.Forms.DialogResult.Retry
-                    Me.openHandler()
+                    Me.closeHandler()
                 Case System.Windows.Forms.DialogResult.Ignore
             End Select
         End Try
@@ -471,6 +473,7 @@ Public Class MtcInterface
         ' disposedValue makes repeated Dispose calls no-ops after the first.
         If Not Me.disposedValue Then
             If disposing Then
+                Me.closeHandler()
             End If
 
         End If
