@@ -172,11 +172,6 @@ void Uusbd_Close(void *husb)
     }
 }
 
-int Uusbd_ResetDevice(void *husb)
-{
-    return valid(husb);
-}
-
 #pragma pack(push, 1)
 typedef struct {
     uint8_t bLength, bDescriptorType;
