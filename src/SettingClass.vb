@@ -84,8 +84,8 @@ Public Class SettingClass
        Public KeyCodes(,) As Byte
        Public titles() As String
        Public selectedprofile As Integer
-	Private v As Integer
-	Private vv As String
+	Private filecount As Integer
+	Private profilefile As String
 
 
 	Private FileName As String
@@ -139,24 +139,24 @@ Public Class SettingClass
            AtsConfirm_setting = CType(buffer.ToString, Integer)
 
            ' If filecount is 0 or less the loop does not run and no profile codes are loaded.
-           v = GetPrivateProfileInt("Profiles", "filecount", 1, settingFilename)
+           filecount = GetPrivateProfileInt("Profiles", "filecount", 1, settingFilename)
            selectedprofile = GetPrivateProfileInt("Profiles", "DefaultProfile", 1, settingFilename)
            ' Rows and columns start at 1, so index 0 of each stays unused. Per profile: 1 EB,
            ' 2..9 B8..B1, 10 N, 11..15 P1..P5, 16..18 reverser F/N/B, 19..23 buttons A, B, C, D
            ' and AtsConfirm, 24..27 cross keys, 28 Select, 29 Start.
-           ReDim KeyCodes(v, 30)
-           ReDim titles(v)
-           For i As Integer = 1 To v Step 1
+           ReDim KeyCodes(filecount, 30)
+           ReDim titles(filecount)
+           For i As Integer = 1 To filecount Step 1
                GetPrivateProfileString("Profiles", i.ToString, "Default", buffer, 512, settingFilename)
                ' Profile files sit beside the settings file. A missing entry gives a file named
                ' "Default".
-               vv = System.IO.Path.GetDirectoryName(settingFilename) & "\" & buffer.ToString
-               DebugTrace.Add("Loading", "ProfileName " & vv)
+               profilefile = System.IO.Path.GetDirectoryName(settingFilename) & "\" & buffer.ToString
+               DebugTrace.Add("Loading", "ProfileName " & profilefile)
                ' If the profile has no Title, its file name without extension is used.
-               GetPrivateProfileString("Summary", "Title", System.IO.Path.GetFileNameWithoutExtension(vv), buffer, 512, vv)
+               GetPrivateProfileString("Summary", "Title", System.IO.Path.GetFileNameWithoutExtension(profilefile), buffer, 512, profilefile)
                titles(i) = buffer.ToString
 
-               GetPrivateProfileString("Code", "EB", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "EB", "FF", buffer, 512, profilefile)
                ' Convert.ToByte with base 16 throws on non-hex text and on values above FF. A
                ' missing key gives "FF".
                KeyCodes(i, 1) = Convert.ToByte(buffer.ToString, 16)
@@ -167,7 +167,7 @@ Public Class SettingClass
                Dim j As Integer
 
                For j = 1 To 8 Step 1
-                   GetPrivateProfileString("Code", "B" & j.ToString, "FF", buffer, 512, vv)
+                   GetPrivateProfileString("Code", "B" & j.ToString, "FF", buffer, 512, profilefile)
                    ' Brakes are stored in reverse: B1 goes to column 9 and B8 to column 2, so
                    ' columns 2..10 run from the strongest brake to neutral.
                    KeyCodes(i, 10 - j) = Convert.ToByte(buffer.ToString, 16)
@@ -175,47 +175,47 @@ Public Class SettingClass
 
 
                For j = 1 To 5 Step 1
-                   GetPrivateProfileString("Code", "P" & j.ToString, "FF", buffer, 512, vv)
+                   GetPrivateProfileString("Code", "P" & j.ToString, "FF", buffer, 512, profilefile)
                    KeyCodes(i, 10 + j) = Convert.ToByte(buffer.ToString, 16)
                Next
 
 
                '-----------------------------------------------
-               GetPrivateProfileString("Code", "N", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "N", "FF", buffer, 512, profilefile)
                KeyCodes(i, 10) = Convert.ToByte(buffer.ToString, 16)
 
 
-               GetPrivateProfileString("Code", "RevF", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "RevF", "FF", buffer, 512, profilefile)
                KeyCodes(i, 16) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "RevN", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "RevN", "FF", buffer, 512, profilefile)
                KeyCodes(i, 17) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "RevB", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "RevB", "FF", buffer, 512, profilefile)
                KeyCodes(i, 18) = Convert.ToByte(buffer.ToString, 16)
 
                '-----------------jibaku-----------------
-               GetPrivateProfileString("Code", "ButtonA", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "ButtonA", "FF", buffer, 512, profilefile)
                KeyCodes(i, 19) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "ButtonB", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "ButtonB", "FF", buffer, 512, profilefile)
                KeyCodes(i, 20) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "ButtonC", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "ButtonC", "FF", buffer, 512, profilefile)
                KeyCodes(i, 21) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "ButtonD", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "ButtonD", "FF", buffer, 512, profilefile)
                KeyCodes(i, 22) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "AtsConfirm", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "AtsConfirm", "FF", buffer, 512, profilefile)
                KeyCodes(i, 23) = Convert.ToByte(buffer.ToString, 16)
                '---------------juji keis---------------
-               GetPrivateProfileString("Code", "ButtonUp", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "ButtonUp", "FF", buffer, 512, profilefile)
                KeyCodes(i, 24) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "ButtonDown", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "ButtonDown", "FF", buffer, 512, profilefile)
                KeyCodes(i, 25) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "ButtonLeft", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "ButtonLeft", "FF", buffer, 512, profilefile)
                KeyCodes(i, 26) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "ButtonRight", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "ButtonRight", "FF", buffer, 512, profilefile)
                KeyCodes(i, 27) = Convert.ToByte(buffer.ToString, 16)
                '-------------atti-------------------
-               GetPrivateProfileString("Code", "Select", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "Select", "FF", buffer, 512, profilefile)
                KeyCodes(i, 28) = Convert.ToByte(buffer.ToString, 16)
-               GetPrivateProfileString("Code", "Start", "FF", buffer, 512, vv)
+               GetPrivateProfileString("Code", "Start", "FF", buffer, 512, profilefile)
                KeyCodes(i, 29) = Convert.ToByte(buffer.ToString, 16)
 
            Next
