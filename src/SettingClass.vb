@@ -33,13 +33,13 @@ Public Class SettingClass
        Public Const JUJI_RIGHT As Integer = 4
 
        Public Sub New()
-           KeyCode_ButtonA(2) = 0
-           KeyCode_ButtonB(2) = 0
-           KeyCode_ButtonC(2) = 0
-           KeyCode_ButtonD(2) = 0
-           KeyCode_ATS(2) = 0
-           KeyCode_Select(2) = 0
-           KeyCode_Start(2) = 0
+           KeyCode_ButtonA(KEYUP) = 0
+           KeyCode_ButtonB(KEYUP) = 0
+           KeyCode_ButtonC(KEYUP) = 0
+           KeyCode_ButtonD(KEYUP) = 0
+           KeyCode_ATS(KEYUP) = 0
+           KeyCode_Select(KEYUP) = 0
+           KeyCode_Start(KEYUP) = 0
        End Sub
        ''' <summary>
        ''' updown must be KEYDOWN or KEYUP; other values throw.
@@ -238,32 +238,31 @@ Public Class SettingClass
        Public Sub ReloadCodes()
            ' selectedprofile must lie in 1..filecount and Load must have run first, or the
            ' KeyCodes lookups throw.
-           NotchCode.EB = CByte(KeyCodes(selectedprofile, 1))
+           NotchCode.EB = KeyCodes(selectedprofile, 1)
            For i As Integer = 1 To 8 Step 1
                NotchCode.Brake(i) = KeyCodes(selectedprofile, 10 - i)
            Next
-           NotchCode.Nutral = CByte(KeyCodes(selectedprofile, 10))
+           NotchCode.Nutral = KeyCodes(selectedprofile, 10)
            For i As Integer = 1 To 5 Step 1
                NotchCode.Power(i) = KeyCodes(selectedprofile, 10 + i)
            Next
            NotchCode.Reverser(MasconKey.REVERSER_F) = KeyCodes(selectedprofile, 16)
            NotchCode.Reverser(MasconKey.REVERSER_N) = KeyCodes(selectedprofile, 17)
            NotchCode.Reverser(MasconKey.REVERSER_B) = KeyCodes(selectedprofile, 18)
-           ' Only index 1 (KEYDOWN) is set from the profile; index 2 (KEYUP) keeps the zero set
-           ' in New.
-           KeyCode_ButtonA(1) = KeyCodes(selectedprofile, 19)
-           KeyCode_ButtonB(1) = KeyCodes(selectedprofile, 20)
-           KeyCode_ButtonC(1) = KeyCodes(selectedprofile, 21)
-           KeyCode_ButtonD(1) = KeyCodes(selectedprofile, 22)
-           KeyCode_ATS(1) = KeyCodes(selectedprofile, 23)
+           ' Only KEYDOWN is set from the profile; KEYUP keeps the zero set in New.
+           KeyCode_ButtonA(KEYDOWN) = KeyCodes(selectedprofile, 19)
+           KeyCode_ButtonB(KEYDOWN) = KeyCodes(selectedprofile, 20)
+           KeyCode_ButtonC(KEYDOWN) = KeyCodes(selectedprofile, 21)
+           KeyCode_ButtonD(KEYDOWN) = KeyCodes(selectedprofile, 22)
+           KeyCode_ATS(KEYDOWN) = KeyCodes(selectedprofile, 23)
 
-           KeyCode_juji(1, 1) = KeyCodes(selectedprofile, 24)
-           KeyCode_juji(2, 1) = KeyCodes(selectedprofile, 25)
-           KeyCode_juji(3, 1) = KeyCodes(selectedprofile, 26)
-           KeyCode_juji(4, 1) = KeyCodes(selectedprofile, 27)
+           KeyCode_juji(JUJI_UP, KEYDOWN) = KeyCodes(selectedprofile, 24)
+           KeyCode_juji(JUJI_DOWN, KEYDOWN) = KeyCodes(selectedprofile, 25)
+           KeyCode_juji(JUJI_LEFT, KEYDOWN) = KeyCodes(selectedprofile, 26)
+           KeyCode_juji(JUJI_RIGHT, KEYDOWN) = KeyCodes(selectedprofile, 27)
 
-           KeyCode_Select(1) = KeyCodes(selectedprofile, 28)
-           KeyCode_Start(1) = KeyCodes(selectedprofile, 29)
+           KeyCode_Select(KEYDOWN) = KeyCodes(selectedprofile, 28)
+           KeyCode_Start(KEYDOWN) = KeyCodes(selectedprofile, 29)
 
        End Sub
    End Class
