@@ -70,9 +70,9 @@ Public Class MtcInterface
 
         Me.openHandler()
 
-        Dim buttonChooseDialog As New ChooseMasconTypeDialog
+        Dim masconTypeDialog As New ChooseMasconTypeDialog
 
-        buttonChooseDialog.ShowDialog()
+        masconTypeDialog.ShowDialog()
 
         ' These two tables are indexed by the same button setting value, so valid settings are
         ' 0 to 13. Values 0 to 3 send axis -1 with keys 0 to 3, and values 4 to 13 send axis
